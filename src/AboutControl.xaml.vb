@@ -34,7 +34,7 @@ Public NotInheritable Class AboutControl
 #End Region
 
     Private Sub HyperlinkButton_Click_1(sender As Object, e As RoutedEventArgs)
-
+        CType(Application.Current, App).PrivacyPolicyShow()
     End Sub
 
 End Class

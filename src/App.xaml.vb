@@ -103,7 +103,7 @@ NotInheritable Partial Class App
         End Select
     End Sub
 
-    Private Async Sub PrivacyPolicyShow()
+    Friend Async Sub PrivacyPolicyShow()
         Dim myJadgeBol = Await Windows.System.Launcher.LaunchUriAsync(New Uri("http://www.privacy-host.example/app/privacypolicy.htm"))
     End Sub
     Private Sub ShowAbout()

@@ -63,6 +63,12 @@ Public Class AppTests
     End Sub
 
     <Fact>
+    Public Sub AboutFlyoutLinkOpensThePrivacyPolicy()
+        Dim output = After(Run("settings", "command About", "click プライバシーポリシー"), "click")
+        Assert.Contains("Launch http://www.privacy-host.example/app/privacypolicy.htm", output)
+    End Sub
+
+    <Fact>
     Public Sub MainPageBackButtonCollapsesTheOverlayFrame()
         Run()
         Dim overlay = CType(Page().FindName("myFrame"), FrameworkElement)
