@@ -29,6 +29,7 @@ Public NotInheritable Class MainPage
     Dim no As Integer = 0
     Public Sub New()
         InitializeComponent()
+        myMap.Credentials = AppID
     End Sub
 
     ''' <summary>

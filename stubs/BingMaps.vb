@@ -2,5 +2,6 @@
 Namespace Bing.Maps
     Public Class Map
         Inherits Windows.UI.Xaml.FrameworkElement
+        Public Property Credentials As String
     End Class
 End Namespace

@@ -64,7 +64,7 @@ Namespace Windows.UI.Xaml
         End Sub
 
         Private Shared Sub Print(e As FrameworkElement, depth As Integer)
-            Dim text = If(TryCast(e, TextBlock)?.Text, TryCast(TryCast(e, ContentControl)?.Content, String))
+            Dim text = If(TryCast(e, TextBlock)?.Text, If(TryCast(TryCast(e, ContentControl)?.Content, String), TryCast(e, Bing.Maps.Map)?.Credentials))
             Dim state = If(e.Visibility = Visibility.Collapsed, "(Collapsed)", "")
             Console.WriteLine(Space(depth * 2) & String.Join(" ", {e.GetType().Name, e.Name, text, state}.Where(Function(s) s <> "")))
             For Each c In e.Items()

@@ -27,7 +27,7 @@ Public Class AppTests
     Public Sub LaunchShowsTheMapPageAndASecondLaunchKeepsIt()
         Dim output = Run()
         Assert.Contains("    MainPage", output)
-        Assert.Contains("Map myMap", output)
+        Assert.Contains("Map myMap YOUR_BING_MAPS_KEY", output)
         Assert.Contains("Frame myFrame (Collapsed)", output)
         Assert.Contains("Button backButton", output)
         Dim first = Page()
