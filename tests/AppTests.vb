@@ -57,15 +57,10 @@ Public Class AppTests
     End Sub
 
     <Fact>
-    Public Sub PrivacyPolicyCommandOpensThePolicy()
-        Dim output = After(Run("settings", "command プライバシーポリシー"), "command")
-        Assert.Contains("Launch http://www.privacy-host.example/app/privacypolicy.htm", output)
-    End Sub
-
-    <Fact>
-    Public Sub AboutFlyoutLinkOpensThePrivacyPolicy()
-        Dim output = After(Run("settings", "command About", "click プライバシーポリシー"), "click")
-        Assert.Contains("Launch http://www.privacy-host.example/app/privacypolicy.htm", output)
+    Public Sub PrivacyPolicyOpensFromTheSettingsPaneAndTheAboutFlyout()
+        Const Launch = "Launch http://www.privacy-host.example/app/privacypolicy.htm"
+        Assert.Contains(Launch, Run("settings", "command プライバシーポリシー"))
+        Assert.Contains(Launch, Run("settings", "command About", "click プライバシーポリシー"))
     End Sub
 
     <Fact>
