@@ -34,7 +34,7 @@ NotInheritable Partial Class App
         ' Runs on every launch, before the frame check, so each launch adds another
         ' CommandsRequested handler. The Count check in onCommandsRequested keeps the commands
         ' from being added twice.
-        SettinsgLoad()
+        SettingsLoad()
         ' ウィンドウがもう内容を持っていない場合、ナビゲーション コンテキストとして機能する Frame を
         ' 作成し、それを現在のウィンドウのコンテンツとして設定します
         If rootFrame Is Nothing Then
@@ -72,7 +72,7 @@ NotInheritable Partial Class App
         deferral.Complete()
     End Sub
 #Region "設定メソッド"
-    Public Sub SettinsgLoad()
+    Public Sub SettingsLoad()
         Dim settings = SettingsPane.GetForCurrentView()
         AddHandler settings.CommandsRequested, AddressOf Me.onCommandsRequested
     End Sub
@@ -82,20 +82,20 @@ NotInheritable Partial Class App
         ' and add nothing.
         If (args.Request.ApplicationCommands.Count = 0) Then
             Dim helpSettings As SettingsCommand
-            Dim mysettingsHandler As UICommandInvokedHandler = New UICommandInvokedHandler(AddressOf onSettingsCommand)
-            helpSettings = New SettingsCommand(SID_About, SLB_About, mysettingsHandler)
+            Dim mySettingsHandler As UICommandInvokedHandler = New UICommandInvokedHandler(AddressOf onSettingsCommand)
+            helpSettings = New SettingsCommand(SID_About, SLB_About, mySettingsHandler)
             args.Request.ApplicationCommands.Add(helpSettings)
             ' The Id must equal a Case constant in onSettingsCommand; here the id and the
             ' label share one string.
-            Dim privacySettings = New SettingsCommand(PRIVACY_ABOUT, PRIVACY_ABOUT, mysettingsHandler)
+            Dim privacySettings = New SettingsCommand(PRIVACY_ABOUT, PRIVACY_ABOUT, mySettingsHandler)
             args.Request.ApplicationCommands.Add(privacySettings)
         End If
     End Sub
 
     Private Sub onSettingsCommand(command As Windows.UI.Popups.IUICommand)
-        Dim mySetingsCommand = CType(command, SettingsCommand)
+        Dim mySettingsCommand = CType(command, SettingsCommand)
         ' Commands are matched by Id; an unmatched Id does nothing.
-        Select Case mySetingsCommand.Id.ToString
+        Select Case mySettingsCommand.Id.ToString
             Case SID_About
                 ShowAbout()
             Case PRIVACY_ABOUT
@@ -110,19 +110,19 @@ NotInheritable Partial Class App
         ' The popup sits at the right edge, for example a 1366-wide window gives Left = 1366 -
         ' 346 = 1020, at full window height.
         Dim width As Double = 346
-        Dim myCountrolPopup = New Popup()
-        myCountrolPopup.IsLightDismissEnabled = True
-        myCountrolPopup.Width = width
-        myCountrolPopup.Height = Window.Current.Bounds.Height
+        Dim myControlPopup = New Popup()
+        myControlPopup.IsLightDismissEnabled = True
+        myControlPopup.Width = width
+        myControlPopup.Height = Window.Current.Bounds.Height
 
         Dim mySettingsPopup = New AboutControl()
         mySettingsPopup.Width = width
         mySettingsPopup.Height = Window.Current.Bounds.Height
 
-        myCountrolPopup.Child = mySettingsPopup
-        myCountrolPopup.SetValue(Canvas.LeftProperty, Window.Current.Bounds.Width - width)
-        myCountrolPopup.SetValue(Canvas.TopProperty, 0)
-        myCountrolPopup.IsOpen = True
+        myControlPopup.Child = mySettingsPopup
+        myControlPopup.SetValue(Canvas.LeftProperty, Window.Current.Bounds.Width - width)
+        myControlPopup.SetValue(Canvas.TopProperty, 0)
+        myControlPopup.IsOpen = True
     End Sub
 #End Region
 End Class

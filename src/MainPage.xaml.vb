@@ -23,7 +23,7 @@ Imports Windows.UI.Xaml.Input
 Public NotInheritable Class MainPage
     Inherits Page
     'CoreDispatcher。
-    Dim myCoreDispacher As CoreDispatcher
+    Dim myCoreDispatcher As CoreDispatcher
     Private Const AppID As String = "YOUR_BING_MAPS_KEY"
     Dim xmldoc As XElement
     Dim no As Integer = 0
