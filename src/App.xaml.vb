@@ -17,7 +17,7 @@ NotInheritable Partial Class App
     Inherits Application
     Private Const SID_About As String = "About"
     Private Const SLB_About As String = "このアプリについて"
-    Private Const PRIVACY_ABOUT As String = "プライバシーポリシー"
+    Private Const PRIVACY_POLICY As String = "プライバシーポリシー"
     Public Sub New()
         Me.InitializeComponent()
     End Sub
@@ -87,7 +87,7 @@ NotInheritable Partial Class App
             args.Request.ApplicationCommands.Add(helpSettings)
             ' The Id must equal a Case constant in onSettingsCommand; here the id and the
             ' label share one string.
-            Dim privacySettings = New SettingsCommand(PRIVACY_ABOUT, PRIVACY_ABOUT, mySettingsHandler)
+            Dim privacySettings = New SettingsCommand(PRIVACY_POLICY, PRIVACY_POLICY, mySettingsHandler)
             args.Request.ApplicationCommands.Add(privacySettings)
         End If
     End Sub
@@ -98,7 +98,7 @@ NotInheritable Partial Class App
         Select Case mySettingsCommand.Id.ToString
             Case SID_About
                 ShowAbout()
-            Case PRIVACY_ABOUT
+            Case PRIVACY_POLICY
                 PrivacyPolicyShow()
         End Select
     End Sub
