@@ -104,7 +104,7 @@ NotInheritable Partial Class App
     End Sub
 
     Friend Async Sub PrivacyPolicyShow()
-        Dim myJadgeBol = Await Windows.System.Launcher.LaunchUriAsync(New Uri("http://www.privacy-host.example/app/privacypolicy.htm"))
+        Await Windows.System.Launcher.LaunchUriAsync(New Uri("http://www.privacy-host.example/app/privacypolicy.htm"))
     End Sub
     Private Sub ShowAbout()
         ' The popup sits at the right edge, for example a 1366-wide window gives Left = 1366 -
